@@ -107,7 +107,7 @@ Module Rultable2SQLUtility
         Return Is連続値状態記述テーブル(idx)
     End Function
 
-    Public Function ArrayUnique(ByVal strArray() As String, ByVal strDelimiter As String, ByVal firstOnly As Boolean) As HashSet(Of String)
+    Public Function ArrayUnique(ByVal strArray() As String, ByVal strDelimiter As String, Optional ByVal firstOnly As Boolean = False) As HashSet(Of String)
         Dim retHS As New HashSet(Of String)
         Dim i As Integer
         Dim token() As String

@@ -261,6 +261,7 @@ Public Class mainForm
             If m_vmsObj.getDataSheetInfo(idx, nRow, nCol, colNames, colTypes) = False Then
                 Return False
             End If
+            inputTypeNo = InputVdtProperty(idx)
 
             Dim info As String
             info = m_vmsObj.getInputVdtFile(0)

@@ -1,0 +1,6 @@
+Public Class Smoke
+    <Fact>
+    Public Sub Works()
+        Assert.True(True)
+    End Sub
+End Class

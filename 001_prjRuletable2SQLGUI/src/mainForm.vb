@@ -12,6 +12,13 @@ Public Class mainForm
     Private Declare Function WaitForSingleObject Lib "kernel32" (ByVal hHandle As Integer, _
                                     ByVal dwMilliseconds As Integer) As Integer
     Private Declare Function CloseHandle Lib "kernel32" (ByVal hObject As Integer) As Integer
+    ' ODBCドライバーマネージャー (unixODBC)
+    Private Declare Function SQLAllocHandle Lib "libodbc.so.2" (ByVal handleType As Short, ByVal inputHandle As IntPtr, ByRef outputHandle As IntPtr) As Short
+    Private Declare Function SQLSetEnvAttr Lib "libodbc.so.2" (ByVal environmentHandle As IntPtr, ByVal attribute As Integer, ByVal value As IntPtr, ByVal stringLength As Integer) As Short
+    Private Declare Ansi Function SQLDataSources Lib "libodbc.so.2" (ByVal environmentHandle As IntPtr, ByVal direction As Short, _
+                               ByVal serverName As System.Text.StringBuilder, ByVal bufferLength1 As Short, ByRef nameLength1 As Short, _
+                               ByVal description As System.Text.StringBuilder, ByVal bufferLength2 As Short, ByRef nameLength2 As Short) As Short
+    Private Declare Function SQLFreeHandle Lib "libodbc.so.2" (ByVal handleType As Short, ByVal handle As IntPtr) As Short
 
     Private colTypes() As Short
     Private nRow As Integer
@@ -298,6 +305,16 @@ Public Class mainForm
                 cmbSQLStyle.SelectedIndex = 0
             End If
 
+            ' ODBCデータソース名の一覧 (SQL_HANDLE_ENV = 1, SQL_ATTR_ODBC_VERSION = 200, SQL_OV_ODBC3 = 3, SQL_FETCH_NEXT = 1)
+            Dim env As IntPtr, dsn As New System.Text.StringBuilder(256), description As New System.Text.StringBuilder(256), dsnLength, descriptionLength As Short
+            cmbDSNList.Items.Clear()
+            SQLAllocHandle(1, IntPtr.Zero, env)
+            SQLSetEnvAttr(env, 200, New IntPtr(3), 0)
+            While SQLDataSources(env, 1, dsn, 256, dsnLength, description, 256, descriptionLength) = 0
+                cmbDSNList.Items.Add(dsn.ToString)
+            End While
+            SQLFreeHandle(1, env)
+
             If cmbDSNList.Items.Count > 0 Then
                 cmbDSNList.SelectedIndex = 0
             End If
@@ -388,7 +405,7 @@ Public Class mainForm
             End If
             Me.txtPassword.Text = sort
 
-            Return False
+            Return True
         Catch ex As Exception
             MessageBox.Show(Me.GetType().FullName.ToString & "/" & System.Reflection.MethodBase.GetCurrentMethod.ToString & vbCr & ex.Message, "エラー", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
             Return False

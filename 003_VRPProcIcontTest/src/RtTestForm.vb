@@ -273,7 +273,7 @@ Public Class RtTestForm
         End If
     End Sub
 
-    Private Sub btnCol_1_Click(sender As System.Object, e As System.EventArgs)
+    Private Sub btnCol_1_Click(sender As System.Object, e As System.EventArgs) Handles btnCol_1.Click
         ' Nothing selected leaves the column name unchanged.
         If lstTargetColumn.SelectedItems.Count <= 0 Then
             Exit Sub
@@ -283,7 +283,7 @@ Public Class RtTestForm
         txtTestColName_1st.Text = colName
     End Sub
 
-    Private Sub btnCol_2_Click(sender As System.Object, e As System.EventArgs)
+    Private Sub btnCol_2_Click(sender As System.Object, e As System.EventArgs) Handles btnCol_2.Click
         If lstTargetColumn.SelectedItems.Count <= 0 Then
             Exit Sub
         End If

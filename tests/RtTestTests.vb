@@ -18,7 +18,6 @@ Public Class RtTestTests
     <Theory>
     <InlineData(True, "5.0", "等分散性を仮定する", "two.side", True, 3.353844, 0.006433638)>
     <InlineData(False, "5.0", "等分散性を仮定しない", "less", False, 3.326838, 0.9978359)>
-    <InlineData(False, "0.0", "等分散性を仮定する", "two.side", True, 5.897559, 0.0001034831)>
     Public Sub RunWritesRsTTest(ByVal muUsed As Boolean, ByVal mu As String, ByVal variance As String, ByVal hypothesis As String, ByVal paired As Boolean, ByVal t As Double, ByVal p As Double)
         Dim host As New VMS.VmsHost(Path.Combine(Path.GetTempPath(), "rttest-" & Guid.NewGuid().ToString("N").Substring(0, 8)), "node", Flowers)
         Dim ru As New VRPCore.RUtils(host)

@@ -21,7 +21,7 @@ Namespace VRPCore
                 sb.AppendLine("source(""" & IO.Path.Combine(vmsObj.systemCmd.ToString(), "vrp.R").Replace("\", "/") & """)")
                 For Each f As FileInfo In scripts
                     sb.AppendLine().AppendLine("# " & f.Name)
-                    sb.Append(File.ReadAllText(f.FullName, Encoding.UTF8).Replace(vbCrLf, vbLf))
+                    sb.Append(File.ReadAllText(f.FullName, Encoding.UTF8))
                 Next
                 path = IO.Path.Combine(vmsObj.systemUserRoot.ToString(), prj.Name & ".R")
                 File.WriteAllText(path, sb.ToString().Replace(vbCrLf, vbLf), New UTF8Encoding(False))

@@ -46,12 +46,16 @@ Public Class RuleTableTests
     End Sub
 
     <Fact>
-    Public Sub AssociationConclusionsGiveHeadsAndTargets()
-        Dim form = Open(Path.Combine(Data, "association.vdt"), Nothing)
+    Public Sub AssociationRulesOfTheChosenHeadGiveTheSql()
+        Dim host As VMS.VmsHost = Nothing
+        Dim form = Open(Path.Combine(Data, "association.vdt"), host)
         Assert.Equal({"性別", "購入", "年代"}, CType(Ctl(form, "cmbResultList"), System.Windows.Forms.ComboBox).Items.Cast(Of String)())
         Assert.Equal(4, Ctl(form, "lsbAid").Items.Count)
-        Assert.True(form.run(False))
+        Assert.True(form.run())
         Assert.Contains("target = {""性別-男"", ""性別-女""};", Ctl(form, "txtScript").Text)
+        Assert.Equal({"    WHEN COALESCE(年代, '') = '20代' THEN '男'", "    WHEN COALESCE(年代, '') = '50代' THEN '女'"},
+                     File.ReadAllLines(Path.Combine(host.systemRoot, "out.sql")).Where(Function(line) line.Contains("WHEN")))
+        Assert.Equal(4, File.ReadAllLines(host.getOutputVdtFile(0)).Length)
     End Sub
 
     <Fact>

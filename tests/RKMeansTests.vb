@@ -2,7 +2,7 @@
 Public Class RKMeansTests
     Private Shared ReadOnly Flowers As String = Path.GetFullPath(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "..", "stubs", "data", "flowers.vdt"))
 
-    ''' <summary>The R object name part of a .vdt path (DESIGN.md).</summary>
+    ''' <summary>The R object name part of a .vdt path as VRPCore.RUtils makes it.</summary>
     Private Shared Function rName(ByVal vdt As String) As String
         Return Text.RegularExpressions.Regex.Replace(Path.ChangeExtension(vdt, Nothing), "[^A-Za-z0-9]", "_")
     End Function

@@ -826,6 +826,7 @@ run_sql_on_db(odbc_def, sql);
 
     Private Sub btnHelp_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnHelp.Click
         Try
+            m_vmsObj.showHelp(Me.Handle.ToInt32())
         Catch ex As Exception
             MessageBox.Show(Me.GetType().FullName.ToString & "/" & System.Reflection.MethodBase.GetCurrentMethod.ToString & vbCr & ex.Message, "エラー", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
         End Try

@@ -251,7 +251,8 @@ Public Class RtTestForm
     End Sub
 
     Private Sub btnReload_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnReload.Click
-
+        initIconData()
+        loadObject()
     End Sub
 #End Region
 

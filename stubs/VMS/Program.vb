@@ -6,6 +6,7 @@ Module Program
     Function Main(ByVal args() As String) As Integer
         Dim className As String = args(0)
         Dim host As New VmsHost(Path.Combine(Path.GetTempPath(), "VMS", className), "node", Path.GetFullPath(args(1)))
+        Environment.SetEnvironmentVariable("PATH", host.systemCmd & Path.PathSeparator & Environment.GetEnvironmentVariable("PATH"))
         Assembly.LoadFrom(Path.Combine(host.systemCmd, className.Substring(0, className.LastIndexOf("."c)) & ".dll"))
         Dim icon As Object = CreateObject(className)
         If icon.GetType().GetMethod("initSet") Is Nothing Then

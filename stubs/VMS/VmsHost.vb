@@ -5,7 +5,7 @@ Public Class VmsHost
     Private ReadOnly _work As String
     Private ReadOnly _node As String
     Private ReadOnly _inputs As String()
-    Private ReadOnly _pending As New List(Of String)
+    Private _pending As New VRPCore.IFOFile
     Private ReadOnly _flow As New VmsPrjFlow
     Private _help As String = ""
 
@@ -144,31 +144,19 @@ Public Class VmsHost
         colNo = startNo
     End Sub
 
-    ' ---- the node's .ifo: one entry a line, the key then its values, tab-separated ----
-
-    Friend Shared Function escape(ByVal s As String) As String
-        Return s.Replace("\", "\\").Replace(vbTab, "\t").Replace(vbCr, "\r").Replace(vbLf, "\n")
-    End Function
-
-    Friend Shared Function unescape(ByVal s As String) As String
-        Return Text.RegularExpressions.Regex.Replace(s, "\\(.)",
-            Function(m) If(m.Value = "\t", vbTab, If(m.Value = "\r", vbCr, If(m.Value = "\n", vbLf, m.Groups(1).Value))))
-    End Function
+    ' ---- the node's .ifo, in the form of VRPCore.IFOFile ----
 
     Public Function readInfoMsg(ByVal key As String, ByRef value As String) As Boolean
-        If Not File.Exists(m_ifoFile) Then Return False
-        For Each line As String In File.ReadAllLines(m_ifoFile, Text.Encoding.UTF8)
-            Dim fields() As String = line.Split(ControlChars.Tab)
-            If unescape(fields(0)) = key Then
-                value = If(fields.Length > 1, unescape(fields(1)), "")
-                Return True
-            End If
-        Next
-        Return False
+        Dim ifo As New VRPCore.IFOFile
+        If Not ifo.load(m_ifoFile) Then Return False
+        Dim values As VRPCore.IFOValues = ifo.getValues(key)
+        If values Is Nothing Then Return False
+        value = If(values.count > 0, values.value(0), "")
+        Return True
     End Function
 
     Public Sub writeInfoMsg(ByVal key As String, ByVal value As String)
-        _pending.Add(escape(key) & ControlChars.Tab & escape(value))
+        _pending.addEntry(key, value)
     End Sub
 
     ''' <summary>Writes the entries given since the last close, then one line an input ("input1=a,1,b,2").</summary>
@@ -177,8 +165,9 @@ Public Class VmsHost
             Dim eq As Integer = inputs(i).IndexOf("="c)
             writeInfoMsg(inputs(i).Substring(0, eq), inputs(i).Substring(eq + 1))
         Next
-        File.WriteAllLines(m_ifoFile, _pending, New Text.UTF8Encoding(False))
-        _pending.Clear()
+        Dim saved As Boolean = _pending.save(m_ifoFile)
+        _pending = New VRPCore.IFOFile
+        If Not saved Then Throw New IOException("cannot write " & m_ifoFile)
     End Sub
 
     ''' <summary>The host's script engine, in the plain stand-in of HostScript.</summary>

@@ -94,18 +94,23 @@ Module HostScript
     ''' <summary>The rules of an association table whose 結論 holds a target item, as rule-table lines.</summary>
     Private Function transformAssocRule(ByVal table() As String, ByVal target() As String) As String()
         Dim heads As List(Of String) = table(0).Split(ControlChars.Tab).ToList
+        Dim premises, conclusions, confidence, support As Integer
+        premises = heads.IndexOf("前提")
+        conclusions = heads.IndexOf("結論")
+        confidence = heads.IndexOf("信頼度")
+        support = heads.IndexOf("サポート")
         Dim rules As New List(Of String) From {
             String.Join(vbTab, "Rule No", "列名", "パターン", "数値From", "数値To", "結論", "確信度", "サポート", "分岐変数・Leaf", "TreeNode番号"),
             String.Join(vbTab, "2", "1", "1", "3", "3", "1", "3", "3", "1", "2")}
         Dim ruleNo As Integer = 0
         For Each row As String In table.Skip(2)
             Dim f() As String = row.Split(ControlChars.Tab)
-            For Each conclusion As String In f(heads.IndexOf("結論")).Split("+"c).Where(Function(item) target.Contains(item))
+            For Each conclusion As String In f(conclusions).Split("+"c).Where(Function(item) target.Contains(item))
                 ruleNo += 1
-                For Each premise As String In f(heads.IndexOf("前提")).Split("+"c)
+                For Each premise As String In f(premises).Split("+"c)
                     Dim dash As Integer = premise.IndexOf("-"c)
                     rules.Add(String.Join(vbTab, ruleNo, premise.Substring(0, dash), premise.Substring(dash + 1), "", "",
-                                          conclusion.Substring(conclusion.IndexOf("-"c) + 1), f(heads.IndexOf("信頼度")), f(heads.IndexOf("サポート")), "", ""))
+                                          conclusion.Substring(conclusion.IndexOf("-"c) + 1), f(confidence), f(support), "", ""))
                 Next
             Next
         Next

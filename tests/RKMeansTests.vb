@@ -90,7 +90,12 @@ Public Class RKMeansTests
         Dim path As String = ""
         Assert.False(New VRPCore.VRPNetwork().ExportPrjFlowToRScript(host, path))
         Dim icon As VRPProcIconClusters.RKMeans = runIcon(host)
-        Assert.True(icon.RunMenu("Rソースエクスポート"))
+        ' The host shows the visible entries of the popup menu; code 12 is the R script export.
+        Dim n As Integer, codes() As Short = Nothing, captions() As String = Nothing, visible() As Boolean = Nothing
+        icon.getNewPopupMenu(n, codes, captions, visible)
+        Dim export As Integer = Array.IndexOf(codes, 12S)
+        Assert.True(visible(export))
+        Assert.True(icon.RunMenu(captions(export)))
         path = IO.Path.Combine(host.systemUserRoot, IO.Path.GetFileName(host.systemRoot) & ".R")
         Dim check As String = IO.Path.Combine(host.systemTemp, "check.vdt")
         Dim objName As String = "vdt_" & rName(host.getOutputVdtFile(0))

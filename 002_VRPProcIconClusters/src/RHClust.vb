@@ -58,21 +58,21 @@ Public Class RHClust
     Public Sub getNewPopupMenu(ByRef nMenuList As Integer, ByRef menuList() As Short, _
                                  ByRef menuCaptionList() As String, ByRef menuVisibleFG() As Boolean)
         ' The arrays are sized to nMenuList and filled from index 1, so index 0 stays unused. The
-        ' second entry is hidden and has no caption.
+        ' first entry is the separator line, the second the export command.
         nMenuList = 2
         ReDim menuList(nMenuList)
         menuList(1) = 17
         menuList(2) = 12
         ReDim menuCaptionList(nMenuList)
-        menuCaptionList(1) = "Rソースエクスポート"
-        menuCaptionList(2) = ""
+        menuCaptionList(1) = ""
+        menuCaptionList(2) = "Rソースエクスポート"
         ReDim menuVisibleFG(nMenuList)
         menuVisibleFG(1) = True
-        menuVisibleFG(2) = False
+        menuVisibleFG(2) = True
     End Sub
 
     Public Function RunMenu(ByVal Caption As String) As Boolean
-        ' This caption must match menuCaptionList(1) exactly, or the export never runs. The
+        ' This caption must match menuCaptionList(2) exactly, or the export never runs. The
         ' function returns True whatever happens.
         If Caption = "Rソースエクスポート" Then
             Dim Utils As New VRPNetwork

@@ -100,18 +100,18 @@ Public Class RKMeans
         menuList(1) = 17 ' Separator = 17
         menuList(2) = 12 ' vmsLIT_RScriptExport = 12
         ReDim menuCaptionList(nMenuList)
-        menuCaptionList(1) = "Rソースエクスポート"
-        ' Item 2 has an empty caption and is hidden, so only item 1 is shown.
-        menuCaptionList(2) = ""
+        menuCaptionList(1) = ""
+        ' Item 1 is the separator line, item 2 the export command that carries the caption.
+        menuCaptionList(2) = "Rソースエクスポート"
         ReDim menuVisibleFG(nMenuList)
         menuVisibleFG(1) = True
-        menuVisibleFG(2) = False
+        menuVisibleFG(2) = True
 
         '注意：menuList(0), menuCaptionList(0), menuVisibleFG(0)は使わないこと
     End Sub
 
     Public Function RunMenu(ByVal Caption As String) As Boolean
-        ' The caption must match menuCaptionList(1) exactly. Any other caption does nothing and
+        ' The caption must match menuCaptionList(2) exactly. Any other caption does nothing and
         ' still returns True. A failed export prints no message.
         If Caption = "Rソースエクスポート" Then
             Dim vrpNet As New VRPCore.VRPNetwork

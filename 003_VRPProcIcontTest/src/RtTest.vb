@@ -75,16 +75,16 @@ Public Class RtTest
         menuList(1) = &H11S ' 区切り線
         menuList(2) = &HCS ' ユーザー定義メニュー(2)
         ReDim menuCaptionList(nMenuList)
-        menuCaptionList(1) = "Rソースエクスポート"
-        menuCaptionList(2) = ""
+        menuCaptionList(1) = ""
+        menuCaptionList(2) = "Rソースエクスポート"
 
         ReDim menuVisibleFG(nMenuList)
         menuVisibleFG(1) = True
-        menuVisibleFG(2) = False
+        menuVisibleFG(2) = True
     End Sub
 
     Public Function RunMenu(ByVal Caption As String) As Boolean
-        ' This must match menuCaptionList(1) exactly. Renaming one without the other stops the
+        ' This must match menuCaptionList(2) exactly. Renaming one without the other stops the
         ' export menu from doing anything.
         If Caption = "Rソースエクスポート" Then
             Dim net As New Vrpcore.VRPNetwork()

@@ -44,12 +44,18 @@ Public Class RKMeansData
     End Sub
 
     ''' <summary>
-    ''' With a non-null source only vars is taken from it; the other fields keep their field
-    ''' initializers here.
+    ''' With a non-null source its vars and settings are copied, the lists as new lists.
     ''' </summary>
     Public Sub New(ByRef data As RKMeansData)
         If data IsNot Nothing Then
             _vars = New IconVars(data.vars)
+            _colNames = New List(Of String)(data.ColNames)
+            _setInitialCenters = data.SetInitialCenters
+            _centers = New List(Of Integer)(data.Centers)
+            _useCenters = data.useCenters
+            _iterMax = data.IterMax
+            _seed = data.Seed
+            _seedAuto = data.SeedAuto
         Else
             _vars = New IconVars
             init()
@@ -203,7 +209,7 @@ Public Class RKMeansData
     Function getSParam_centers(Optional bNL As Boolean = False) As String
         Dim n As Integer = _centers.Count
         ' A single center is written as a bare scalar and several as c(...). An empty list returns
-        ' NULL.
+        ' centers=NULL.
         If n = 1 Then
             Return String.Format("centers={0}", _centers(0))
         ElseIf n > 1 Then
@@ -221,7 +227,7 @@ Public Class RKMeansData
             str += ")"
             Return str
         Else
-            Return "NULL"
+            Return "centers=NULL"
         End If
     End Function
 

@@ -24,10 +24,18 @@ Public Class RuleTableTests
         Assert.Equal(File.ReadAllText(Path.Combine(Data, "ruletable.vdt")), File.ReadAllText(host.getOutputVdtFile(0)))
         Assert.Contains("WHEN COALESCE(性別, 'none') = '男' AND 20 <= COALESCE(年齢, 0)", File.ReadAllText(Path.Combine(host.systemRoot, "out.sql")))
 
+        ' The second start: a new host on the same work folder; loadObject also hands it the icon's I/O and help info.
+        Dim second As New VMS.VmsHost(host.systemRoot, "node", Path.Combine(Data, "ruletable.vdt"))
         Dim again As New prjRuletable2SQLGUI.mainForm
-        again.loadObject(host)
+        again.loadObject(second)
         Assert.Equal("none", Ctl(again, "txtMissingString").Text)
         Assert.Equal(Path.Combine(host.systemRoot, "out.sql"), Ctl(again, "txtSQLFileSelect").Text)
+        Dim out As New StringWriter
+        Dim console As TextWriter = System.Console.Out
+        System.Console.SetOut(out)
+        second.showHelp(0)
+        System.Console.SetOut(console)
+        Assert.Contains("help: 7045", out.ToString())
     End Sub
 
     <Theory>

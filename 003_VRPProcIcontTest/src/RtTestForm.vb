@@ -19,7 +19,8 @@ Public Class RtTestForm
             txtDebug.Location = New Point(0, 0)
             DebugMessageFlag = False
             ' Debug messages are switched on only when a file named devuser_test.txt exists in the
-            ' user's Personal folder.
+            ' user's Personal folder. The blank box across the top covers the debug tabs' buttons, so
+            ' it is shown to ordinary users and hidden in debug mode.
             If (IO.File.Exists(String.Concat(System.Environment.GetFolderPath(System.Environment.SpecialFolder.Personal), "\devuser_test.txt"))) Then
                 DebugMessageFlag = True
             End If

@@ -23,7 +23,7 @@ Module RuletableCommon
 
     Public Function IOInfoSetup(ByRef m_vmsObj) As Boolean
         Try
-            Dim capFileName As String
+            Dim helpContext As String
             Dim orgIcon As String = "search_class_hsmm.ico"
 
             ' Names are filled in only while unset, so names given before this call are kept.
@@ -46,12 +46,12 @@ Module RuletableCommon
             End If
 
             m_paramFormCancelIsPushed = False
-            capFileName = "7045"
+            helpContext = "7045"
 
             If debugMessageFlag Then m_vmsObj.printMsgToVMS("First output file name: " & m_outputName(0))
 
             m_vmsObj.setIOInfo(m_nInput, m_inputName, m_inputChangeable, m_nOutput, _
-                                             m_outputName, m_outputChangeable, orgIcon, capFileName)
+                                             m_outputName, m_outputChangeable, orgIcon, helpContext)
             IOInfoSetup = True
 
         Catch ex As Exception

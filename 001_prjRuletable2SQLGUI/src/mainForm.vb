@@ -249,8 +249,6 @@ Public Class mainForm
 
     Public Function loadInfo() As Boolean
         Try
-            Dim nInputs As Integer = 0
-
             ' 「Outputテーブル」オブジェクトの「入力」ポート・「入力DB」にレコードがある
 
             If debugMessageFlag Then
@@ -319,91 +317,91 @@ Public Class mainForm
                 cmbDSNList.SelectedIndex = 0
             End If
 
-            Dim sort, str As String
-            sort = ""
+            Dim value, str As String
+            value = ""
             str = "欠損整数"
             ' Reading stops at the first key readInfoMsg does not find. Controls read earlier keep
             ' their loaded values, and later ones keep their current values.
-            If Not m_vmsObj.readInfoMsg(str, sort) Then
+            If Not m_vmsObj.readInfoMsg(str, value) Then
                 Return True
             End If
             ' makeInfo writes this value with Decimal.ToString, so both sides use the current
             ' culture. A value outside the control's range of ±2147483647 makes the Value setter
             ' throw.
-            Me.nudMissingInteger.Value = Decimal.Parse(sort)
+            Me.nudMissingInteger.Value = Decimal.Parse(value)
 
             str = "欠損実数"
-            If Not m_vmsObj.readInfoMsg(str, sort) Then
+            If Not m_vmsObj.readInfoMsg(str, value) Then
                 Return True
             End If
-            Me.nudMissingReal.Value = Decimal.Parse(sort)
+            Me.nudMissingReal.Value = Decimal.Parse(value)
 
             str = "欠損文字列"
-            If Not m_vmsObj.readInfoMsg(str, sort) Then
+            If Not m_vmsObj.readInfoMsg(str, value) Then
                 Return True
             End If
-            Me.txtMissingString.Text = sort
+            Me.txtMissingString.Text = value
 
             str = "対象DBTable名"
-            If Not m_vmsObj.readInfoMsg(str, sort) Then
+            If Not m_vmsObj.readInfoMsg(str, value) Then
                 Return True
             End If
-            Me.txtTargetDBTableName.Text = sort
+            Me.txtTargetDBTableName.Text = value
 
             str = "結果DBTable名"
-            If Not m_vmsObj.readInfoMsg(str, sort) Then
+            If Not m_vmsObj.readInfoMsg(str, value) Then
                 Return True
             End If
-            Me.txtResultDBTableName.Text = sort
+            Me.txtResultDBTableName.Text = value
 
             str = "SQL出力ファイル"
-            If Not m_vmsObj.readInfoMsg(str, sort) Then
+            If Not m_vmsObj.readInfoMsg(str, value) Then
                 Return True
             End If
-            Me.txtSQLFileSelect.Text = sort
+            Me.txtSQLFileSelect.Text = value
 
             str = "結論列"
-            If Not m_vmsObj.readInfoMsg(str, sort) Then
+            If Not m_vmsObj.readInfoMsg(str, value) Then
                 Return True
             End If
-            Me.cmbResultList.Text = sort
+            Me.cmbResultList.Text = value
 
             str = "SQL文スタイル"
-            If Not m_vmsObj.readInfoMsg(str, sort) Then
+            If Not m_vmsObj.readInfoMsg(str, value) Then
                 Return True
             End If
-            Me.cmbSQLStyle.Text = sort
+            Me.cmbSQLStyle.Text = value
 
             str = "DSN"
-            If Not m_vmsObj.readInfoMsg(str, sort) Then
+            If Not m_vmsObj.readInfoMsg(str, value) Then
                 Return True
             End If
-            Me.cmbDSNList.Text = sort
+            Me.cmbDSNList.Text = value
 
             str = "SQL文ファイルへ出力"
-            If Not m_vmsObj.readInfoMsg(str, sort) Then
+            If Not m_vmsObj.readInfoMsg(str, value) Then
                 Return True
             End If
             ' Boolean.Parse accepts the "True" or "False" written by Checked.ToString in makeInfo.
-            Me.chkSQLFileOutput.Checked = Boolean.Parse(sort)
+            Me.chkSQLFileOutput.Checked = Boolean.Parse(value)
 
             str = "SQL発行"
-            If Not m_vmsObj.readInfoMsg(str, sort) Then
+            If Not m_vmsObj.readInfoMsg(str, value) Then
                 Return True
             End If
-            Me.chkSQLRun.Checked = Boolean.Parse(sort)
+            Me.chkSQLRun.Checked = Boolean.Parse(value)
 
             str = "ユーザー名"
-            If Not m_vmsObj.readInfoMsg(str, sort) Then
+            If Not m_vmsObj.readInfoMsg(str, value) Then
                 Return True
             End If
-            Me.txtUserName.Text = sort
+            Me.txtUserName.Text = value
 
             str = "パスワード"
-            If Not m_vmsObj.readInfoMsg(str, sort) Then
+            If Not m_vmsObj.readInfoMsg(str, value) Then
                 Return True
             End If
-            Me.txtPassword.Text = sort
+            Me.txtPassword.Text = value
 
             Return True
         Catch ex As Exception
@@ -425,71 +423,71 @@ Public Class mainForm
             SetupOutputTableInfo()
             IOInfoSetup(m_vmsObj)
 
-            Dim key, sort As String
+            Dim key, value As String
 
             ' These keys must match the ones read in loadInfo character for character, or the
             ' value is not restored.
             key = "欠損整数"
-            sort = nudMissingInteger.Value.ToString.Trim
-            m_vmsObj.writeInfoMsg(key, sort)
+            value = nudMissingInteger.Value.ToString.Trim
+            m_vmsObj.writeInfoMsg(key, value)
 
             key = "欠損実数"
-            sort = nudMissingReal.Value.ToString.Trim
-            m_vmsObj.writeInfoMsg(key, sort)
+            value = nudMissingReal.Value.ToString.Trim
+            m_vmsObj.writeInfoMsg(key, value)
 
             key = "欠損文字列"
-            sort = txtMissingString.Text.Trim
-            m_vmsObj.writeInfoMsg(key, sort)
+            value = txtMissingString.Text.Trim
+            m_vmsObj.writeInfoMsg(key, value)
 
             key = "対象DBTable名"
-            sort = txtTargetDBTableName.Text.ToString.Trim
-            m_vmsObj.writeInfoMsg(key, sort)
+            value = txtTargetDBTableName.Text.ToString.Trim
+            m_vmsObj.writeInfoMsg(key, value)
 
             key = "結果DBTable名"
-            sort = txtResultDBTableName.Text.ToString.Trim
-            m_vmsObj.writeInfoMsg(key, sort)
+            value = txtResultDBTableName.Text.ToString.Trim
+            m_vmsObj.writeInfoMsg(key, value)
 
             key = "SQL出力ファイル"
-            sort = txtSQLFileSelect.Text.ToString.Trim
-            m_vmsObj.writeInfoMsg(key, sort)
+            value = txtSQLFileSelect.Text.ToString.Trim
+            m_vmsObj.writeInfoMsg(key, value)
 
             key = "結論列"
-            sort = cmbResultList.Text.ToString.Trim
-            m_vmsObj.writeInfoMsg(key, sort)
+            value = cmbResultList.Text.ToString.Trim
+            m_vmsObj.writeInfoMsg(key, value)
 
             key = "SQL文スタイル"
-            sort = cmbSQLStyle.Text.ToString.Trim
-            m_vmsObj.writeInfoMsg(key, sort)
+            value = cmbSQLStyle.Text.ToString.Trim
+            m_vmsObj.writeInfoMsg(key, value)
 
             key = "DSN"
-            sort = cmbDSNList.Text.ToString.Trim
-            m_vmsObj.writeInfoMsg(key, sort)
+            value = cmbDSNList.Text.ToString.Trim
+            m_vmsObj.writeInfoMsg(key, value)
 
             key = "SQL文ファイルへ出力"
-            sort = chkSQLFileOutput.Checked.ToString.Trim
-            m_vmsObj.writeInfoMsg(key, sort)
+            value = chkSQLFileOutput.Checked.ToString.Trim
+            m_vmsObj.writeInfoMsg(key, value)
 
             key = "SQL発行"
-            sort = chkSQLRun.Checked.ToString.Trim
-            m_vmsObj.writeInfoMsg(key, sort)
+            value = chkSQLRun.Checked.ToString.Trim
+            m_vmsObj.writeInfoMsg(key, value)
 
             key = "ユーザー名"
-            sort = txtUserName.Text.ToString.Trim
-            m_vmsObj.writeInfoMsg(key, sort)
+            value = txtUserName.Text.ToString.Trim
+            m_vmsObj.writeInfoMsg(key, value)
 
             key = "パスワード"
-            sort = txtPassword.Text.ToString.Trim
-            m_vmsObj.writeInfoMsg(key, sort)
+            value = txtPassword.Text.ToString.Trim
+            m_vmsObj.writeInfoMsg(key, value)
 
             Dim info As String
-            Dim tilesIndex As Integer
+            Dim inputCount As Integer
 
-            tilesIndex = GetInputFile()
-            ' A VB array declared with bound tilesIndex has tilesIndex + 1 slots. Only the first
-            ' tilesIndex are filled.
-            Dim Inputs(tilesIndex) As String
+            inputCount = GetInputFile()
+            ' A VB array declared with bound inputCount has inputCount + 1 slots. Only the first
+            ' inputCount are filled.
+            Dim Inputs(inputCount) As String
 
-            For index As Integer = 0 To tilesIndex - 1 Step 1
+            For index As Integer = 0 To inputCount - 1 Step 1
                 If m_vmsObj.getDataSheetSize(index, nCol2, nRow2) = False Then
                     MessageBox.Show("loadObject getDataSheetSize error", "エラー", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
                     Return False
@@ -509,7 +507,7 @@ Public Class mainForm
                 ' input give "input1=a,1,b,2".
                 Inputs(index) = info.Substring(0, info.Length - 1)
             Next
-            m_vmsObj.writeInfoMsgClose(tilesIndex, Inputs)
+            m_vmsObj.writeInfoMsgClose(inputCount, Inputs)
 
             Return True
         Catch ex As Exception
@@ -522,11 +520,8 @@ Public Class mainForm
         Try
             dumpResultName.Clear()
 
-            ' スクリプトコードの保存
-            Dim ss As String = txtScript.Text.Trim
-
             ' スクリプトコードの付与
-            Dim comb, retFiles As String
+            Dim comb As String
 
             ' The script text is rebuilt from scratch on every call. Anything typed into txtScript
             ' beforehand is replaced.
@@ -716,19 +711,18 @@ run_sql_on_db(odbc_def, sql);
                 TempPath = TempPath & "/"
             End If
 
-            Dim info As String = m_vmsObj.getATempFileName
-            Dim ifoFile = info
+            Dim scriptFile As String = m_vmsObj.getATempFileName
 
-            If File.Exists(ifoFile) Then
-                File.Delete(ifoFile)
+            If File.Exists(scriptFile) Then
+                File.Delete(scriptFile)
             End If
 
-            Dim ansFile As String = ifoFile & ".ans"
+            Dim ansFile As String = scriptFile & ".ans"
             If File.Exists(ansFile) Then
                 File.Delete(ansFile)
             End If
 
-            fsWrite = New FileStream(ifoFile, IO.FileMode.Create)
+            fsWrite = New FileStream(scriptFile, IO.FileMode.Create)
             Dim sw = New StreamWriter(fsWrite, System.Text.Encoding.GetEncoding("shift-jis"))
             sw.WriteLine(strScript)
 
@@ -738,7 +732,7 @@ run_sql_on_db(odbc_def, sql);
             SetupOutputTableInfo()
             IOInfoSetup(m_vmsObj)
 
-            Return ifoFile
+            Return scriptFile
         Catch ex As Exception
             MessageBox.Show(Me.GetType().FullName.ToString & "/" & System.Reflection.MethodBase.GetCurrentMethod.ToString & vbCr & ex.Message, "エラー", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
             Return ""
@@ -753,13 +747,13 @@ run_sql_on_db(odbc_def, sql);
     Public Function seperatorFullPath(ByRef fPath As String, sep As String) As String
         Try
             Dim ret As String = ""
-            Dim tilesIndex As Int16
+            Dim charIndex As Int16
 
-            For tilesIndex = 1 To Len(fPath)
-                If Asc(Mid(fPath, tilesIndex, 1)) = 92 Then
+            For charIndex = 1 To Len(fPath)
+                If Asc(Mid(fPath, charIndex, 1)) = 92 Then
                     ret = ret & sep
                 Else
-                    ret = ret & Mid(fPath, tilesIndex, 1)
+                    ret = ret & Mid(fPath, charIndex, 1)
                 End If
             Next
             Return ret
@@ -838,8 +832,6 @@ run_sql_on_db(odbc_def, sql);
 
         Dim fd As New OpenFileDialog()
 
-        Dim ifoFile As String
-
         '．FileName プロパティ (初期表示するファイル名)
         fd.FileName = "default.sql"
 
@@ -865,9 +857,7 @@ run_sql_on_db(odbc_def, sql);
         fd.CheckPathExists = True
 
         If (fd.ShowDialog() = System.Windows.Forms.DialogResult.OK) Then
-            ifoFile = fd.FileName
-
-            Me.txtSQLFileSelect.Text = ifoFile
+            Me.txtSQLFileSelect.Text = fd.FileName
 
         End If
     End Sub

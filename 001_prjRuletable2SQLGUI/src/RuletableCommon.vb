@@ -32,16 +32,14 @@ Module RuletableCommon
                 ' An upper bound of 1 makes two slots, but only slot 0 is filled and the count
                 ' given to the host is m_nInput.
                 ReDim m_inputName(m_nInput)
-                Dim idx As Integer = 0
-                m_inputName(idx) = "table"
+                m_inputName(0) = "table"
                 m_inputChangeable = False
             End If
 
             If m_outputName Is Nothing Then
                 m_nOutput = 1
                 ReDim m_outputName(m_nOutput)
-                Dim idx As Integer = 0
-                m_outputName(idx) = "result"
+                m_outputName(0) = "result"
                 m_outputChangeable = False
             End If
 

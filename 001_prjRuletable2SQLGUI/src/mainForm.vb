@@ -53,7 +53,7 @@ Public Class mainForm
 
             InitializeComponent()
         Catch ex As Exception
-            MessageBox.Show(Me.GetType().FullName.ToString & "/" & System.Reflection.MethodBase.GetCurrentMethod.ToString & vbCr & ex.Message, "エラー", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
+            MessageBox.Show(Me.GetType().FullName & "/" & System.Reflection.MethodBase.GetCurrentMethod.ToString & vbCr & ex.Message, "エラー", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
         End Try
 
     End Sub
@@ -87,7 +87,7 @@ Public Class mainForm
                 cmbResultList.Text = ""
             End If
         Catch ex As Exception
-            MessageBox.Show(Me.GetType().FullName.ToString & "/" & System.Reflection.MethodBase.GetCurrentMethod.ToString & vbCr & ex.Message, "エラー", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
+            MessageBox.Show(Me.GetType().FullName & "/" & System.Reflection.MethodBase.GetCurrentMethod.ToString & vbCr & ex.Message, "エラー", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
         End Try
     End Sub
 #End Region
@@ -110,7 +110,7 @@ Public Class mainForm
 
             Return True
         Catch ex As Exception
-            MessageBox.Show(Me.GetType().FullName.ToString & "/" & System.Reflection.MethodBase.GetCurrentMethod.ToString & vbCr & ex.Message, "エラー", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
+            MessageBox.Show(Me.GetType().FullName & "/" & System.Reflection.MethodBase.GetCurrentMethod.ToString & vbCr & ex.Message, "エラー", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
             Return False
         End Try
     End Function
@@ -188,7 +188,7 @@ Public Class mainForm
                 End If
             Next
             For i As Integer = 0 To dumpResultName.Count - 1 Step 1
-                txtScript.Text &= "dump_to_file (" & dumpResultName(i).ToString & ", """ & vdt(i).ToString & """);" & vbCrLf
+                txtScript.Text &= "dump_to_file (" & dumpResultName(i).ToString & ", """ & vdt(i) & """);" & vbCrLf
             Next
 
             fName = txtScript.Text.Trim
@@ -241,7 +241,7 @@ Public Class mainForm
             Return True
         Catch ex As Exception
             m_vmsObj.printMsgToVMS(m_vmsObj.myCaptionName & ": 異常終了")
-            MessageBox.Show(Me.GetType().FullName.ToString & "/" & System.Reflection.MethodBase.GetCurrentMethod.ToString & vbCr & ex.Message, "エラー", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
+            MessageBox.Show(Me.GetType().FullName & "/" & System.Reflection.MethodBase.GetCurrentMethod.ToString & vbCr & ex.Message, "エラー", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
             Return False
         End Try
     End Function
@@ -405,7 +405,7 @@ Public Class mainForm
 
             Return True
         Catch ex As Exception
-            MessageBox.Show(Me.GetType().FullName.ToString & "/" & System.Reflection.MethodBase.GetCurrentMethod.ToString & vbCr & ex.Message, "エラー", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
+            MessageBox.Show(Me.GetType().FullName & "/" & System.Reflection.MethodBase.GetCurrentMethod.ToString & vbCr & ex.Message, "エラー", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
             Return False
         End Try
     End Function
@@ -440,27 +440,27 @@ Public Class mainForm
             m_vmsObj.writeInfoMsg(key, value)
 
             key = "対象DBTable名"
-            value = txtTargetDBTableName.Text.ToString.Trim
+            value = txtTargetDBTableName.Text.Trim
             m_vmsObj.writeInfoMsg(key, value)
 
             key = "結果DBTable名"
-            value = txtResultDBTableName.Text.ToString.Trim
+            value = txtResultDBTableName.Text.Trim
             m_vmsObj.writeInfoMsg(key, value)
 
             key = "SQL出力ファイル"
-            value = txtSQLFileSelect.Text.ToString.Trim
+            value = txtSQLFileSelect.Text.Trim
             m_vmsObj.writeInfoMsg(key, value)
 
             key = "結論列"
-            value = cmbResultList.Text.ToString.Trim
+            value = cmbResultList.Text.Trim
             m_vmsObj.writeInfoMsg(key, value)
 
             key = "SQL文スタイル"
-            value = cmbSQLStyle.Text.ToString.Trim
+            value = cmbSQLStyle.Text.Trim
             m_vmsObj.writeInfoMsg(key, value)
 
             key = "DSN"
-            value = cmbDSNList.Text.ToString.Trim
+            value = cmbDSNList.Text.Trim
             m_vmsObj.writeInfoMsg(key, value)
 
             key = "SQL文ファイルへ出力"
@@ -472,11 +472,11 @@ Public Class mainForm
             m_vmsObj.writeInfoMsg(key, value)
 
             key = "ユーザー名"
-            value = txtUserName.Text.ToString.Trim
+            value = txtUserName.Text.Trim
             m_vmsObj.writeInfoMsg(key, value)
 
             key = "パスワード"
-            value = txtPassword.Text.ToString.Trim
+            value = txtPassword.Text.Trim
             m_vmsObj.writeInfoMsg(key, value)
 
             Dim info As String
@@ -511,7 +511,7 @@ Public Class mainForm
 
             Return True
         Catch ex As Exception
-            MessageBox.Show(Me.GetType().FullName.ToString & "/" & System.Reflection.MethodBase.GetCurrentMethod.ToString & vbCr & ex.Message, "エラー", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
+            MessageBox.Show(Me.GetType().FullName & "/" & System.Reflection.MethodBase.GetCurrentMethod.ToString & vbCr & ex.Message, "エラー", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
             Return False
         End Try
     End Function
@@ -593,7 +593,7 @@ dump_to_file (Ruletable, "{2}");
 </Script>
             ' An XML literal's Value holds LF-only line breaks. They are widened to CRLF so the
             ' script matches the CRLF lines appended around it.
-            outStr = xml.Value.ToString.Replace(vbLf, vbCrLf)
+            outStr = xml.Value.Replace(vbLf, vbCrLf)
 
             txtScript.Text &= vbCrLf & String.Format(outStr, comb, str, fileName)
 
@@ -605,12 +605,10 @@ cmd =
 
 sys_command_batch (cmd, "single");
 </Script>
-            outStr = xml.Value.ToString.Replace(vbLf, vbCrLf)
+            outStr = xml.Value.Replace(vbLf, vbCrLf)
             Dim sqlType As String
             ' Any style not listed here falls back to "MS".
             If cmbSQLStyle.Text = "MS SQLServer" Then
-                sqlType = "MS"
-            ElseIf cmbSQLStyle.Text = "MS SQLServer" Then
                 sqlType = "MS"
             ElseIf cmbSQLStyle.Text = "Oracle" Then
                 sqlType = "ORACLE"
@@ -640,7 +638,7 @@ odbc_def={{"odbc", "DSN={0}", "User ID={1}", "Password={2}"}};
 sql=read_from_text_file("{3}");{4}
 run_sql_on_db(odbc_def, sql);
 </Script>
-                outStr = xml.Value.ToString.Replace(vbLf, vbCrLf)
+                outStr = xml.Value.Replace(vbLf, vbCrLf)
 
                 Dim forDebug As String
                 If debugMessageFlag Then
@@ -663,7 +661,7 @@ run_sql_on_db(odbc_def, sql);
 
             Return True
         Catch ex As Exception
-            MessageBox.Show(Me.GetType().FullName.ToString & "/" & System.Reflection.MethodBase.GetCurrentMethod.ToString & vbCr & ex.Message, "エラー", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
+            MessageBox.Show(Me.GetType().FullName & "/" & System.Reflection.MethodBase.GetCurrentMethod.ToString & vbCr & ex.Message, "エラー", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
             Return False
         End Try
     End Function
@@ -688,7 +686,7 @@ run_sql_on_db(odbc_def, sql);
             Loop While index <= 10000
             Return index
         Catch ex As Exception
-            MessageBox.Show(Me.GetType().FullName.ToString & "/" & System.Reflection.MethodBase.GetCurrentMethod.ToString & vbCr & ex.Message, "エラー", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
+            MessageBox.Show(Me.GetType().FullName & "/" & System.Reflection.MethodBase.GetCurrentMethod.ToString & vbCr & ex.Message, "エラー", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
             Return 0
         End Try
     End Function
@@ -734,7 +732,7 @@ run_sql_on_db(odbc_def, sql);
 
             Return scriptFile
         Catch ex As Exception
-            MessageBox.Show(Me.GetType().FullName.ToString & "/" & System.Reflection.MethodBase.GetCurrentMethod.ToString & vbCr & ex.Message, "エラー", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
+            MessageBox.Show(Me.GetType().FullName & "/" & System.Reflection.MethodBase.GetCurrentMethod.ToString & vbCr & ex.Message, "エラー", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
             Return ""
         End Try
     End Function
@@ -758,7 +756,7 @@ run_sql_on_db(odbc_def, sql);
             Next
             Return ret
         Catch ex As Exception
-            MessageBox.Show(Me.GetType().FullName.ToString & "/" & System.Reflection.MethodBase.GetCurrentMethod.ToString & vbCr & ex.Message, "エラー", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
+            MessageBox.Show(Me.GetType().FullName & "/" & System.Reflection.MethodBase.GetCurrentMethod.ToString & vbCr & ex.Message, "エラー", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
             Return ""
         End Try
     End Function
@@ -773,7 +771,7 @@ run_sql_on_db(odbc_def, sql);
             ReDim m_outputName(m_nOutput)
             m_outputName(0) = "result"
         Catch ex As Exception
-            MessageBox.Show(Me.GetType().FullName.ToString & "/" & System.Reflection.MethodBase.GetCurrentMethod.ToString & vbCr & ex.Message, "エラー", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
+            MessageBox.Show(Me.GetType().FullName & "/" & System.Reflection.MethodBase.GetCurrentMethod.ToString & vbCr & ex.Message, "エラー", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
         End Try
     End Sub
 
@@ -784,7 +782,7 @@ run_sql_on_db(odbc_def, sql);
             m_paramFormCancelIsPushed = True
             Me.Close()
         Catch ex As Exception
-            MessageBox.Show(Me.GetType().FullName.ToString & "/" & System.Reflection.MethodBase.GetCurrentMethod.ToString & vbCr & ex.Message, "エラー", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
+            MessageBox.Show(Me.GetType().FullName & "/" & System.Reflection.MethodBase.GetCurrentMethod.ToString & vbCr & ex.Message, "エラー", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
         End Try
     End Sub
 
@@ -814,7 +812,7 @@ run_sql_on_db(odbc_def, sql);
             m_vmsObj.runIsOk = True
             Me.Close()
         Catch ex As Exception
-            MessageBox.Show(Me.GetType().FullName.ToString & "/" & System.Reflection.MethodBase.GetCurrentMethod.ToString & vbCr & ex.Message, "エラー", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
+            MessageBox.Show(Me.GetType().FullName & "/" & System.Reflection.MethodBase.GetCurrentMethod.ToString & vbCr & ex.Message, "エラー", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
         End Try
     End Sub
 
@@ -822,7 +820,7 @@ run_sql_on_db(odbc_def, sql);
         Try
             m_vmsObj.showHelp(Me.Handle.ToInt32())
         Catch ex As Exception
-            MessageBox.Show(Me.GetType().FullName.ToString & "/" & System.Reflection.MethodBase.GetCurrentMethod.ToString & vbCr & ex.Message, "エラー", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
+            MessageBox.Show(Me.GetType().FullName & "/" & System.Reflection.MethodBase.GetCurrentMethod.ToString & vbCr & ex.Message, "エラー", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
         End Try
 
     End Sub

@@ -75,10 +75,10 @@ Public Class RHClust
         ' This caption must match menuCaptionList(2) exactly, or the export never runs. The
         ' function returns True whatever happens.
         If Caption = "Rソースエクスポート" Then
-            Dim Utils As New VRPNetwork
+            Dim vrpNet As New VRPNetwork
             Dim outScriptFullPath As String = ""
 
-            If Utils.ExportPrjFlowToRScript(_vmsObj, outScriptFullPath) Then
+            If vrpNet.ExportPrjFlowToRScript(_vmsObj, outScriptFullPath) Then
                 _vmsObj.printMsgToVMS(String.Format("Rスクリプトが({0})にエクスポートされました", outScriptFullPath))
             End If
         End If

@@ -152,7 +152,7 @@ Public Class RHClustData
 
     Public Function getSParam_clusterNum() As String
         ' For example, 3 gives k=3.
-        Return String.Format("k={0}", CStr(_clusterNum))
+        Return String.Format("k={0}", _clusterNum)
     End Function
 
     '改行を挿入する要素間隔

@@ -203,7 +203,6 @@ Public Partial Class RHClustForm
         ' METRIC================================
         ' 初期化
         cmbMetric.SelectedIndex = -1
-        Dim resultSt As String = data.Metric
         ' An empty saved value leaves the combo unselected, so OK will ask for a choice.
         If data.Metric <> "" Then
             cmbMetric.SelectedItem = data.Metric
@@ -212,7 +211,6 @@ Public Partial Class RHClustForm
         ' METHOD================================
         ' 初期化
         cmbMethod.SelectedIndex = -1
-        resultSt = data.Method
         If data.Method <> "" Then
             cmbMethod.SelectedItem = data.Method
         End If
@@ -250,7 +248,7 @@ Public Partial Class RHClustForm
         If Not rc Is Nothing AndAlso
             rc.Succeeded Then
             If Not _ru.writeVdtForOutVars(_data.vars) Then
-                _ru.printMsgToVMS(String.Format("vdtファイルの生成に失敗しました"))
+                _ru.printMsgToVMS("vdtファイルの生成に失敗しました")
                 Return False
             End If
         Else

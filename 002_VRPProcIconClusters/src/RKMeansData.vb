@@ -84,7 +84,7 @@ Public Class RKMeansData
     ''' they keep their prior contents when their keys are absent.
     ''' </summary>
     Public Sub setDefaultValues()
-        _setInitialCenters = 1
+        _setInitialCenters = typeInitialCenters.CLUSTER_NUM
         _centers.Clear()
         _centers.Add(1)
         _useCenters = False
@@ -203,7 +203,7 @@ Public Class RKMeansData
     End Function
 
     Function getSParam_setInitialCenters() As String
-        Return String.Format("setInitialCenters={0}", CStr(_setInitialCenters))
+        Return String.Format("setInitialCenters={0}", _setInitialCenters)
     End Function
 
     Function getSParam_centers(Optional bNL As Boolean = False) As String

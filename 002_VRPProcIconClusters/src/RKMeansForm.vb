@@ -181,7 +181,7 @@ Public Class RKMeansForm
                 For i = 0 To _colNames.Length - 1
                     ' Only columns with type code 2 or 3 are listed. Any other column cannot be
                     ' checked or saved.
-                    If _colType(i) = 2 Or _colType(i) = 3 Then
+                    If _colType(i) = RServCommon.RSTYPE.integer Or _colType(i) = RServCommon.RSTYPE.real Then
                         clistColNames.Items.Add(_colNames(i))
                     End If
                 Next i
@@ -212,13 +212,13 @@ Public Class RKMeansForm
         numCluster.Maximum = _nRow
         numUpperRank.Maximum = _nRow
 
-        If data.SetInitialCenters = 1 Then
+        If data.SetInitialCenters = RKMeansData.typeInitialCenters.CLUSTER_NUM Then
             rbtCluster.Checked = True
 
             If Not data.Centers Is Nothing AndAlso data.Centers.Count > 0 Then
                 numCluster.Value = Math.Min(data.Centers(0), _nRow)
             End If
-        ElseIf data.SetInitialCenters = 2 Then
+        ElseIf data.SetInitialCenters = RKMeansData.typeInitialCenters.CENTER_ROW_INDEX Then
             rbtCenter.Checked = True
 
             Dim ss As String = ""
@@ -232,11 +232,11 @@ Public Class RKMeansForm
             For k = 1 To data.Centers.Count - 1
                 ' This builds text such as "3,7,12", which updateDataWithForm splits on commas
                 ' again.
-                ss = ss & "," & CStr(data.Centers(k))
+                ss = ss & "," & data.Centers(k)
             Next k
 
             txCenterRowIndexs.Text = ss
-        ElseIf data.SetInitialCenters = 3 Then
+        ElseIf data.SetInitialCenters = RKMeansData.typeInitialCenters.UPPER_RANK Then
             rbtUpperRank.Checked = True
             If (Not data.Centers Is Nothing) AndAlso (data.Centers.Count > 0) Then
                 numUpperRank.Value = Math.Min(data.Centers(0), _nRow)
@@ -266,7 +266,7 @@ Public Class RKMeansForm
         Dim j As Integer
         Dim idx As Integer
         If rbtCenter.Checked Then
-            data.SetInitialCenters = 2
+            data.SetInitialCenters = RKMeansData.typeInitialCenters.CENTER_ROW_INDEX
 
             rowidxs = Split(txCenterRowIndexs.Text, ",")
 
@@ -290,12 +290,12 @@ Public Class RKMeansForm
                 End Try
             Next
         ElseIf rbtCluster.Checked Then
-            data.SetInitialCenters = 1
+            data.SetInitialCenters = RKMeansData.typeInitialCenters.CLUSTER_NUM
             ' The control's range fits in Int32, so the conversion cannot overflow.
             Dim v As Integer = Convert.ToInt32(numCluster.Value)
             data.Centers.Add(v)
         ElseIf rbtUpperRank.Checked Then
-            data.SetInitialCenters = 3
+            data.SetInitialCenters = RKMeansData.typeInitialCenters.UPPER_RANK
             Dim v As Integer = Convert.ToInt32(numUpperRank.Value)
             data.Centers.Add(v)
         End If
@@ -323,7 +323,7 @@ Public Class RKMeansForm
 
         If Not result Is Nothing AndAlso result.Succeeded Then
             If Not _ru.writeVdtForOutVars(_data.vars) Then
-                _ru.printMsgToVMS(String.Format("vdtファイルの生成に失敗しました"))
+                _ru.printMsgToVMS("vdtファイルの生成に失敗しました")
                 Return False
             End If
         Else
@@ -333,7 +333,7 @@ Public Class RKMeansForm
         Return True
     End Function
 
-    Private Sub cheangeInitialCenterMethod(ByVal method As RKMeansData.typeInitialCenters)
+    Private Sub changeInitialCenterMethod(ByVal method As RKMeansData.typeInitialCenters)
         ' The option to treat the initial centres as analysis data only applies to the two
         ' row-based methods. It is disabled when a cluster count is given.
         If method = RKMeansData.typeInitialCenters.CLUSTER_NUM Then
@@ -445,15 +445,15 @@ Public Class RKMeansForm
     End Sub
 
     Private Sub rbtCenter_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles rbtCenter.CheckedChanged
-        cheangeInitialCenterMethod(RKMeansData.typeInitialCenters.CENTER_ROW_INDEX)
+        changeInitialCenterMethod(RKMeansData.typeInitialCenters.CENTER_ROW_INDEX)
     End Sub
 
     Private Sub rbtCluster_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles rbtCluster.CheckedChanged
-        cheangeInitialCenterMethod(RKMeansData.typeInitialCenters.CLUSTER_NUM)
+        changeInitialCenterMethod(RKMeansData.typeInitialCenters.CLUSTER_NUM)
     End Sub
 
     Private Sub rbtUpperRank_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles rbtUpperRank.CheckedChanged
-        cheangeInitialCenterMethod(RKMeansData.typeInitialCenters.UPPER_RANK)
+        changeInitialCenterMethod(RKMeansData.typeInitialCenters.UPPER_RANK)
     End Sub
 
     Private Function checkCenterRowIndices1(ByVal text As String, ByVal maxRow As Long) As Boolean

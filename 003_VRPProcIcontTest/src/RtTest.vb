@@ -72,8 +72,8 @@ Public Class RtTest
         ' The arrays are 1-based here: index 0 stays unused and entries 1 and 2 hold the two menu
         ' items.
         ReDim menuList(nMenuList)
-        menuList(1) = &H11S ' 区切り線
-        menuList(2) = &HCS ' ユーザー定義メニュー(2)
+        menuList(1) = 17 ' 区切り線
+        menuList(2) = 12 ' ユーザー定義メニュー(2)
         ReDim menuCaptionList(nMenuList)
         menuCaptionList(1) = ""
         menuCaptionList(2) = "Rソースエクスポート"
@@ -87,7 +87,7 @@ Public Class RtTest
         ' This must match menuCaptionList(2) exactly. Renaming one without the other stops the
         ' export menu from doing anything.
         If Caption = "Rソースエクスポート" Then
-            Dim net As New Vrpcore.VRPNetwork()
+            Dim net As New VRPCore.VRPNetwork()
             Dim path As String = ""
             If net.ExportPrjFlowToRScript(_vmsObj, path) Then
                 _vmsObj.printMsgToVMS(String.Format("Rスクリプトが({0})にエクスポートされました", path))

@@ -6,12 +6,12 @@ Public Class RtTestData
             Return "RtTest"
         End Get
     End Property
-    Private _vars As Vrpcore.IconVars
+    Private _vars As VRPCore.IconVars
     Private paramDescs As New List(Of String)
     Private Const NL As String = vbCrLf
 
     Public Sub New()
-        _vars = New Vrpcore.IconVars
+        _vars = New VRPCore.IconVars
         init()
     End Sub
     ''' <summary>
@@ -20,9 +20,9 @@ Public Class RtTestData
     ''' </summary>
     Public Sub New(ByRef data As RtTestData)
         If Not data Is Nothing Then
-            _vars = New Vrpcore.IconVars(data.vars)
+            _vars = New VRPCore.IconVars(data.vars)
         Else
-            _vars = New Vrpcore.IconVars()
+            _vars = New VRPCore.IconVars()
             init()
         End If
     End Sub
@@ -35,7 +35,7 @@ Public Class RtTestData
         _vars.o.addVar("result")
         _vars.o.changable = False
     End Sub
-    Public ReadOnly Property vars() As Vrpcore.IconVars
+    Public ReadOnly Property vars() As VRPCore.IconVars
         Get
             Return _vars
         End Get
@@ -56,7 +56,7 @@ Public Class RtTestData
 #Region "ifoファイル書き込み/読み込み"
     Public Function loadFromIfo(ByVal ifoPath As String) As Boolean
         Dim _tmp As Boolean
-        Dim ifo As New Vrpcore.IFOFile()
+        Dim ifo As New VRPCore.IFOFile()
         If ifo.load(ifoPath) = False Then
             Return False
         End If
@@ -143,8 +143,8 @@ Public Class RtTestData
         Return True
 
     End Function
-    Public Function saveToIfo(ByVal ifoPath As String, ByVal ru As Vrpcore.RUtils) As Boolean
-        Dim ifo As New Vrpcore.IFOFile()
+    Public Function saveToIfo(ByVal ifoPath As String, ByVal ru As VRPCore.RUtils) As Boolean
+        Dim ifo As New VRPCore.IFOFile()
         Try
             ifo.addEntry("function", "prjCommonActiveX.clsStart:VRPProcIcontTest.RtTest", False)
             ifo.addEntry("key", 0, False)
@@ -173,7 +173,7 @@ Public Class RtTestData
 
             Return ifo.save(ifoPath)
         Catch ex As Exception
-            Vrpcore.VRPLog.errLn(ex.Message)
+            VRPCore.VRPLog.errLn(ex.Message)
             Return False
         End Try
     End Function
@@ -195,17 +195,17 @@ Public Class RtTestData
         ' paired = F).
         For i As Integer = 0 To paramDescs.Count - 2
             retScript &= _
-                   String.Format("{0}{0}{1}", vbTab, paramDescs(i).ToString) & "," & vbNewLine
+                   String.Format("{0}{0}{1}", vbTab, paramDescs(i)) & "," & vbNewLine
         Next i
         retScript &= _
-               String.Format("{0}{0}{1}", vbTab, paramDescs(paramDescs.Count - 1).ToString) & NL
+               String.Format("{0}{0}{1}", vbTab, paramDescs(paramDescs.Count - 1)) & NL
         retScript &= vbTab & ")" & vbNewLine
 
         Return retScript
 
     End Function
 
-    Public Function genScript(ByVal ru As Vrpcore.RUtils) As String
+    Public Function genScript(ByVal ru As VRPCore.RUtils) As String
 
         ' local({ ... }) keeps the wrapped input and output variables from leaking into the R
         ' global environment.
@@ -227,20 +227,20 @@ Public Class RtTestData
         ' entries.
         paramDescs.Clear()
         Dim str As String
-        Dim sublet As String
+        Dim yValue As String
         ' When chkMuUsed is set, y becomes the empty vector c() and the second column name is not
         ' passed.
         If chkMuUsed Then
-            sublet = String.Format("c()")
+            yValue = "c()"
         Else
-            sublet = toRString(txtTestColName_2nd)
+            yValue = toRString(txtTestColName_2nd)
         End If
 
         str = "mu = " & toRNumber(txtMuValue)
         paramDescs.Add(str)
         str = "x = " & toRString(txtTestColName_1st)
         paramDescs.Add(str)
-        str = "y = " & sublet
+        str = "y = " & yValue
         paramDescs.Add(str)
         str = "alternative = " & toRString(cbxHypothesis)
         paramDescs.Add(str)

@@ -11,7 +11,7 @@ Public Class RtTestForm
     Private DebugMessageFlag As Boolean   '=trueでデバグメッセージ有効
 
 #Region " フォーム関連 "
-    Private Sub RColTypeChangeForm_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub RtTestForm_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Try
             'メッセージログの初期設定
             txtDebug.Text = ""
@@ -103,7 +103,7 @@ Public Class RtTestForm
             If _ru.DataTypeI2S(types(i)) = "文字列" Then
                 Continue For
             End If
-            str = String.Format("{0}", names(i))
+            str = names(i)
             lstTargetColumn.Items.Add(str)
             txtTestColName_1st.Items.Add(str)
             txtTestColName_2nd.Items.Add(str)
@@ -187,7 +187,7 @@ Public Class RtTestForm
         If result IsNot Nothing AndAlso result.Succeeded Then
             'タスクが成功していれば
             If Not _ru.writeVdtForOutVars(_data.vars) Then
-                _ru.printMsgToVMS(String.Format("vdtファイルの生成に失敗しました"))
+                _ru.printMsgToVMS("vdtファイルの生成に失敗しました")
                 Return False
             End If
         Else
@@ -257,7 +257,7 @@ Public Class RtTestForm
     End Sub
 #End Region
 
-    Private Sub chkUsedMu_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles chkMuUsed.CheckedChanged
+    Private Sub chkMuUsed_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles chkMuUsed.CheckedChanged
         ' With μ on, the test uses one column, so the second column, the variance assumption and
         ' paired mode are disabled; with μ off, the μ value is disabled instead.
         If chkMuUsed.Checked = True Then

@@ -1,6 +1,6 @@
 ' Stand-in for the desktop host that loads the plug-ins. It is not the host: it holds only the
 ' members that the plug-ins call late-bound, and does their part on plain files in one work folder
-' (the node's .ifo, its output .vdt files, a temp and a user folder). Formats: shared/PLAN.md.
+' (the node's .ifo, its output .vdt files, a temp and a user folder).
 Public Class VmsHost
     Private ReadOnly _work As String
     Private ReadOnly _node As String

@@ -116,7 +116,7 @@ Public Class mainForm
     End Function
 #End Region
 
-#Region "makeScriptFilee"
+#Region "makeScriptFile"
     ''' <summary>
     ''' Passing False builds the script file and saves the settings without executing anything.
     ''' </summary>
